@@ -25,14 +25,14 @@ Partial Class Inventory_MaterialInSockForTransfer
         Dim listTransferData As List(Of POSInventoryPOROModule.MaterialTransferAndCurrentAmount_Data)
         Dim msg As String = ""
         Dim tmpStringbuild As System.Text.StringBuilder
-        Dim maxI As Integer
+        Dim previousRowClass As Integer
         Dim jsString As String = ""
         docData = New POSInventoryPOROModule.Document_Data
         docBatchData = New POSInventoryPOROModule.RequestAndPrepareBatch_Data
         objInv = New POSInventoryPOROModule.POSInventoryPOROModule(objDB, objCnn, CInt(Request.QueryString("StaffID")), CInt(Request.QueryString("DocumentShopID")), CInt(Request.QueryString("LangID")))
         listTransferData = New List(Of POSInventoryPOROModule.MaterialTransferAndCurrentAmount_Data)
         SetLanguage()
-        maxI = 0
+        previousRowClass = 0
         If Request.QueryString("Action") = 1 Then
             If objInv.LoadDocumentDetail(CInt(Request.QueryString("DocumentID")), CInt(Request.QueryString("DocumentShopID")), False, 0, 0, docData, msg) = True Then
                 objInv.CheckMaterialInStockEnoughForTransferDocument(docData, listTransferData)
@@ -48,12 +48,12 @@ Partial Class Inventory_MaterialInSockForTransfer
         If listTransferData.Count > 0 Then
 
             For i As Integer = 0 To listTransferData.Count - 1
-                If maxI = 0 Then
+                If previousRowClass = 0 Then
                     tmpStringbuild.Append("<tr class=""row1"">")
-                    maxI = 1
+                    previousRowClass = 1
                 Else
                     tmpStringbuild.Append("<tr class=""row0"">")
-                    maxI = 0
+                    previousRowClass = 0
                 End If
                 tmpStringbuild.Append("<td style=""text-align:center;"">" & CStr(i + 1) & "</td>")
                 tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).MaterialCode.ToString & "</td>")
