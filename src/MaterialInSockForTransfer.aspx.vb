@@ -56,10 +56,10 @@ Partial Class Inventory_MaterialInSockForTransfer
                     previousRowClass = 0
                 End If
                 tmpStringbuild.Append("<td style=""text-align:center;"">" & CStr(i + 1) & "</td>")
-                tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).MaterialCode.ToString & "</td>")
+                tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).MaterialCode & "</td>")
                 tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).MaterialName & "</td>")
-                tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).TransferDisplayText.ToString & "</td>")
-                tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).CurrentStockDisplayText.ToString & "</td>")
+                tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).TransferDisplayText & "</td>")
+                tmpStringbuild.Append(" <td style=""text-align:left;"">" & listTransferData.Item(i).CurrentStockDisplayText & "</td>")
                 tmpStringbuild.Append("</tr>")
             Next
             tr1.Text = tmpStringbuild.ToString
