@@ -26,7 +26,6 @@ Partial Class Inventory_MaterialInSockForTransfer
         Dim msg As String = ""
         Dim tmpStringbuild As System.Text.StringBuilder
         Dim previousRowClass As Integer
-        Dim jsString As String = ""
         docData = New POSInventoryPOROModule.Document_Data
         docBatchData = New POSInventoryPOROModule.RequestAndPrepareBatch_Data
         objInv = New POSInventoryPOROModule.POSInventoryPOROModule(objDB, objCnn, CInt(Request.QueryString("StaffID")), CInt(Request.QueryString("DocumentShopID")), CInt(Request.QueryString("LangID")))
@@ -72,7 +71,6 @@ Partial Class Inventory_MaterialInSockForTransfer
 
             Dim Language_Filename As String
             Dim LanguageXML_FullPath As String
-            Dim i As Integer = 0
 
             Language_Filename = "Language02.xml"
             LanguageXML_FullPath = Request.PhysicalApplicationPath
